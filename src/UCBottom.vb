@@ -16,9 +16,9 @@ Public Class UCBottom
         lsvError.Columns.Clear()
         ' Columns are keyed by the Error_list_Item names; the widths given here are replaced at
         ' once by UCBottom_Resize.
-        lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.META_NAME), "META NAME", lsvError.Width / 100 * 30)
-        lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.ERROR_TEXT), "★ 확 인 사 항 ★", lsvError.Width - (lsvError.Width / 100 * 60))
-        lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.CONTROL_NAME), "CONTROL NAME", lsvError.Width / 100 * 30)
+        lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.META_NAME), "META NAME", CInt(lsvError.Width / 100 * 30))
+        lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.ERROR_TEXT), "★ 확 인 사 항 ★", CInt(lsvError.Width - (lsvError.Width / 100 * 60)))
+        lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.CONTROL_NAME), "CONTROL NAME", CInt(lsvError.Width / 100 * 30))
         lsvError.Columns.Add(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.KORNAME), "한글명 ", 0)
         ' Called directly so the widths apply on first show, not only after a later resize.
         UCBottom_Resize(sender, e)

@@ -1621,6 +1621,7 @@ Partial Public Class CXmlLoadProcessor01
 
 							If TypeOf (Value) Is Date Then
 								CType(ResultFindControl(0), System.Windows.Forms.DateTimePicker).Value = CDate(Value)
+								CType(ResultFindControl(0), System.Windows.Forms.DateTimePicker).Checked = True
 							Else
 								' A failed conversion returns Nothing, which CDate turns into the
 								' default Date in year 1. That is below the picker's MinDate, so
@@ -1630,6 +1631,7 @@ Partial Public Class CXmlLoadProcessor01
 								' ArgumentOutOfRangeException; this check returns Nothing instead.
 								If CType(ResultFindControl(0), System.Windows.Forms.DateTimePicker).MinDate <= DateControlValue And CType(ResultFindControl(0), System.Windows.Forms.DateTimePicker).MaxDate >= DateControlValue Then
 									CType(ResultFindControl(0), System.Windows.Forms.DateTimePicker).Value = CDate(GetValueMetaValue(ValType, CStr(Value)))
+									CType(ResultFindControl(0), System.Windows.Forms.DateTimePicker).Checked = True
 								Else
 
 									Return Nothing

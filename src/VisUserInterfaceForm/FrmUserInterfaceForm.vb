@@ -84,4 +84,84 @@ Public Enum XmlSaveFileAttrName
     TYPE
     CTRL_TYPE
 End Enum
+
+''' <summary>
+''' The main window: toolbar on top, PanelContents with the UCTop header as Controls(0) and the
+''' screen as Controls(1), and the UCBottom error list below.
+''' </summary>
+Public Class frmUserInterfaceForm
+
+    Private _BodyUserControl As UserControl
+    Private _IsClosing As Boolean = False
+
+    Public Sub New(ByVal body As UserControl)
+        InitializeComponent()
+        _BodyUserControl = body
+        PanelContents.Controls.Add(body)
+        Text = body.Text
+    End Sub
+
+    Public ReadOnly Property BodyUserControl() As UserControl
+        Get
+            Return _BodyUserControl
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True once the window starts closing, so the fields skip their Leave checks.
+    ''' </summary>
+    Public ReadOnly Property IsClosing() As Boolean
+        Get
+            Return _IsClosing
+        End Get
+    End Property
+
+    Private Sub frmUserInterfaceForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If TypeOf _BodyUserControl Is IUIFormStandard Then
+            CType(_BodyUserControl, IUIFormStandard).InitalizeFormControls()
+        End If
+        frmUserInterfaceForm_Resize(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Mono disables the owner window while a dialog is open; the fields would take that for their
+    ''' own disabling, which empties them, so only enabling is passed on.
+    ''' </summary>
+    Protected Overrides Sub OnEnabledChanged(ByVal e As System.EventArgs)
+        If Enabled Then MyBase.OnEnabledChanged(e)
+    End Sub
+
+    Private Sub frmUserInterfaceForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
+        _IsClosing = True
+    End Sub
+
+    ''' <summary>
+    ''' Places the header across the top of PanelContents and the screen below it.
+    ''' </summary>
+    Public Sub frmUserInterfaceForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+        If _BodyUserControl Is Nothing Then Exit Sub
+        UCTop1.SetBounds(0, PanelContents.AutoScrollPosition.Y, Math.Max(PanelContents.ClientSize.Width, _BodyUserControl.Width), UCTop1.Height)
+        _BodyUserControl.Location = New Point(0, UCTop1.Bottom)
+    End Sub
+
+    Private Sub ToolStrip1_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
+        If Not TypeOf _BodyUserControl Is ITopToolBar Then Exit Sub
+        Dim body As ITopToolBar = CType(_BodyUserControl, ITopToolBar)
+        If e.ClickedItem Is btnSave Then
+            body.OnSave()
+        ElseIf e.ClickedItem Is btnErrorCheck Then
+            body.OnErrorCheck()
+        ElseIf e.ClickedItem Is btnOpen Then
+            body.OnOpen()
+        ElseIf e.ClickedItem Is btnPreview Then
+            body.OnPreview()
+        ElseIf e.ClickedItem Is btnPrint Then
+            body.OnPrint()
+        ElseIf e.ClickedItem Is btnClose Then
+            body.OnClose()
+        ElseIf e.ClickedItem Is btnClear Then
+            body.OnClear()
+        End If
+    End Sub
+End Class
 End Namespace
