@@ -132,6 +132,7 @@ Public Class ucExternalPayGuaranteeIssue
         If document Is Nothing Then Return False
         Using dialog As New PrintPreviewDialog
             dialog.Document = document
+            dialog.Size = ParentForm.Size
             dialog.ShowDialog()
         End Using
         Return True
@@ -169,7 +170,7 @@ Public Class ucExternalPayGuaranteeIssue
         top += Font.GetHeight(e.Graphics) * 2
         For Each line As String In PrintLines
             Dim height As Single = e.Graphics.MeasureString(line, Font, e.MarginBounds.Width).Height
-            e.Graphics.DrawString(line, Font, Brushes.Black, New RectangleF(e.MarginBounds.Left, top, e.MarginBounds.Width, height))
+            e.Graphics.DrawString(line, Font, Brushes.Black, New RectangleF(e.MarginBounds.Left, top, e.MarginBounds.Width, e.MarginBounds.Bottom - top))
             top += height + 4
         Next
     End Sub
