@@ -89,7 +89,7 @@ Public Class ucExternalPayGuaranteeIssue
     ''' <summary>
     ''' Adds the country's name to the saved file, so the printed page shows it.
     ''' </summary>
-    Private Function AddCountryName(ByRef returnvalue As List(Of PairCollection(Of String, String))) As Boolean
+    Public Function AddCountryName(ByRef returnvalue As List(Of PairCollection(Of String, String))) As Boolean
         returnvalue.Add(CXml_META_VALUE.MakeMetaValue("COUNTRY_NAME", CXmlLoadProcessor01.FindTextByValueInCountryTypedDataList(CountryList, CStr(cboCountry.SelectedValue)), "STRING"))
         Return True
     End Function

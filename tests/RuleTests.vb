@@ -29,14 +29,27 @@ Public Class RuleTests
         Assert.Null(GlobalModule.FilterStringEnterKey(""))
     End Sub
 
+    Private Class AmountBox
+        Inherits VisCurrencyTextBox.CurrencyTextBox
+        Public Function Press(ByVal key As Char) As Boolean
+            Dim e As New KeyPressEventArgs(key)
+            OnKeyPress(e)
+            Return Not e.Handled
+        End Function
+    End Class
+
     <Fact>
-    Public Sub CurrencyTextBoxShowsSeparatorsAndLimitsIntegerDigits()
-        Dim box As New VisCurrencyTextBox.CurrencyTextBox
+    Public Sub CurrencyTextBoxShowsSeparatorsAndRefusesDigitsPastAmountLength()
+        Dim box As New AmountBox
         box.Text = "1234567.50"
         Assert.Equal("1,234,567.50", box.Text)
         Assert.Equal("1234567.50", box.GetCurrencyData())
-        box.AmountLength = 3
-        box.Text = "12345"
-        Assert.Equal("123", box.Text)
+        Assert.False(box.Press("A"c))
+        Assert.False(box.Press("."c))
+        box.AmountLength = 7
+        box.SelectionStart = 0
+        Assert.False(box.Press("9"c))
+        box.SelectionStart = box.Text.Length
+        Assert.True(box.Press("9"c))
     End Sub
 End Class

@@ -1,7 +1,7 @@
 Namespace Global.VisCurrencyTextBox
 ''' <summary>
-''' Amount box: takes digits and one decimal point, shows thousands separators and keeps at most
-''' AmountLength integer digits (no limit when 0 or less).
+''' Amount box: takes digits and one decimal point, shows thousands separators and lets no more
+''' than AmountLength integer digits be typed (no limit when 0 or less).
 ''' </summary>
 Public Class CurrencyTextBox
     Inherits System.Windows.Forms.TextBox
@@ -19,9 +19,16 @@ Public Class CurrencyTextBox
         Return Text.Replace(",", "")
     End Function
 
+    ''' <summary>
+    ''' Takes control keys, digits and a first decimal point; a digit that would make the integer
+    ''' part longer than AmountLength is refused.
+    ''' </summary>
     Protected Overrides Sub OnKeyPress(ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Not (Char.IsControl(e.KeyChar) Or Char.IsDigit(e.KeyChar) Or (e.KeyChar = "."c And Not Text.Contains("."))) Then
+        Dim point As Integer = Text.IndexOf("."c)
+        If Not (Char.IsControl(e.KeyChar) Or Char.IsDigit(e.KeyChar) Or (e.KeyChar = "."c And point < 0)) Then
             e.Handled = True
+        ElseIf Char.IsDigit(e.KeyChar) And AmountLength > 0 And SelectionLength = 0 And (point < 0 Or SelectionStart <= point) Then
+            e.Handled = GetCurrencyData().Split("."c)(0).Length >= AmountLength
         End If
         MyBase.OnKeyPress(e)
     End Sub
@@ -31,7 +38,6 @@ Public Class CurrencyTextBox
         Dim point As Integer = amount.IndexOf("."c)
         Dim integral As String = If(point < 0, amount, amount.Substring(0, point)).TrimStart("0"c)
         Dim fraction As String = If(point < 0, "", "." & amount.Substring(point + 1).Replace(".", ""))
-        If AmountLength > 0 And integral.Length > AmountLength Then integral = integral.Substring(0, AmountLength)
         If integral.Length = 0 And amount.Length > 0 Then integral = "0"
         For i As Integer = integral.Length - 3 To 1 Step -3
             integral = integral.Insert(i, ",")
