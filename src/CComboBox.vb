@@ -11,7 +11,6 @@ Public Class CComboBox
 
     Protected Overrides Sub OnSelectedIndexChanged(ByVal e As System.EventArgs)
         MyBase.OnSelectedIndexChanged(e)
-        preIndex = SelectedIndex
     End Sub
 
     ''' <summary>

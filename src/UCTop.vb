@@ -39,7 +39,7 @@ Public Class UCTop
     ''' fields.
     ''' </summary>
     Private Sub PictureBox1_LoadCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles PictureBox1.LoadCompleted
-        ImageLocation = PictureBox1.ImageLocation
-        HeadImage = PictureBox1.Image
+        ImageSource = PictureBox1.ImageLocation
+        HeaderImage = PictureBox1.Image
     End Sub
 End Class

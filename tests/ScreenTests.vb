@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 
 Public Class ScreenTests
 
-    Private Shared Function Field(Of T As Control)(ByVal screen As Control, ByVal name As String) As T
+    Friend Shared Function Field(Of T As Control)(ByVal screen As Control, ByVal name As String) As T
         Return CType(screen.Controls.Find(name, True)(0), T)
     End Function
 
