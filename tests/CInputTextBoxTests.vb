@@ -24,7 +24,7 @@ Public Class CInputTextBoxTests
             Next
         End Sub
 
-        Public Sub Enter()
+        Public Sub FocusBox()
             OnGotFocus(EventArgs.Empty)
         End Sub
 
@@ -110,7 +110,7 @@ Public Class CInputTextBoxTests
             Dim box As KeyBox = HostedBox(window, CInputType.InputMode.EnglishNumber)
             box.TextDefault = "NONE"
             Assert.Equal("NONE", box.Text)
-            box.Enter()
+            box.FocusBox()
             Assert.Equal("", box.Text)
             box.LeaveBox()
             Assert.Equal("NONE", box.Text)

@@ -110,6 +110,18 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub FieldsKeepTheirTextWhileTheWindowIsDisabledForADialog()
+        Dim screen As New ucExternalPayGuaranteeIssue
+        Using window As New frmUserInterfaceForm(screen)
+            window.Show()
+            Field(Of CInputTextBox)(screen, "txtApplicant").Text = "ACME"
+            window.Enabled = False
+            window.Enabled = True
+            Assert.Equal("ACME", Field(Of CInputTextBox)(screen, "txtApplicant").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CloseMarksTheWindowClosingAndDisposesIt()
         Dim screen As New ucExternalPayGuaranteeIssue
         Dim window As New frmUserInterfaceForm(screen)
