@@ -122,6 +122,22 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub EnterMovesFocusToTheNextFieldAndEscBack()
+        Dim screen As New ucExternalPayGuaranteeIssue
+        Using window As New frmUserInterfaceForm(screen)
+            window.Show()
+            Dim applicant As CInputTextBox = Field(Of CInputTextBox)(screen, "txtApplicant")
+            Dim guarantee As CInputTextBox = Field(Of CInputTextBox)(screen, "txtGuaranteeText")
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            applicant.Focus()
+            GetType(Control).GetMethod("OnKeyUp", flags).Invoke(applicant, {New KeyEventArgs(Keys.Enter)})
+            Assert.True(guarantee.Focused)
+            GetType(Control).GetMethod("OnKeyPress", flags).Invoke(guarantee, {New KeyPressEventArgs(ChrW(27))})
+            Assert.True(applicant.Focused)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CloseMarksTheWindowClosingAndDisposesIt()
         Dim screen As New ucExternalPayGuaranteeIssue
         Dim window As New frmUserInterfaceForm(screen)

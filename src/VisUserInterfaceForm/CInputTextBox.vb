@@ -386,7 +386,7 @@ Public Class CInputTextBox
                 ' instead of replacing the text with a line break.
                 If Me.SelectionLength = Me.Text.Length Then
                     If Me.SelectionLength > 0 Then
-                        SendKeys.Send("{TAB}")
+                        Me.FindForm().SelectNextControl(Me, True, True, True, True)
                         e.Handled = True
                         Exit Sub
                     End If
@@ -440,7 +440,7 @@ Public Class CInputTextBox
                 End If
             Else
                 ' Outside UseTransferInputMode, Enter never inserts a line break. In single-line
-                ' boxes KeyUp turns it into a Tab.
+                ' boxes KeyUp moves focus to the next control, as Tab does.
                 e.Handled = True
             End If
             Exit Sub
@@ -490,7 +490,7 @@ Public Class CInputTextBox
             Exit Sub
         ElseIf iKeyData = 27 Then       'shift -tab , ^[
             ' Esc moves focus back to the previous control.
-            SendKeys.Send("+{TAB}")
+            Me.FindForm().SelectNextControl(Me, False, True, True, True)
             e.Handled = True
             Exit Sub
         ElseIf iKeyData = 24 Then       '^[x]
@@ -1938,13 +1938,13 @@ Public Class CInputTextBox
 
         REM 한줄 텍스트박스에서 EnterKey 는 다음 컨트롤로 이동.
         If Not Me.Multiline And e.KeyCode = Keys.Enter Then
-            ' In a single-line box Enter moves focus on by sending a Tab, while Shift+Enter does
-            ' nothing.
+            ' In a single-line box Enter moves focus to the next control, as Tab does, while
+            ' Shift+Enter does nothing.
             If e.Shift Then
                 e.Handled = True
             Else
                 e.Handled = True
-                SendKeys.Send("{TAB}")
+                Me.FindForm().SelectNextControl(Me, True, True, True, True)
             End If
         Else
             If e.KeyCode = (Keys.V Or Keys.Control) Then
