@@ -74,6 +74,15 @@ Public Class CInputTextBoxTests
             untranslated.UseTranslatedString = False
             untranslated.Type("5$&")
             Assert.Equal("5USD&", untranslated.Text)
+
+            Dim lines As KeyBox = HostedBox(window, CInputType.InputMode.EnglishNumber)
+            lines.UseTransferInputMode = True
+            lines.MaxInputLine = 5
+            lines.Text = "ABCDEF" & vbCrLf & "D"
+            lines.SelectionStart = lines.Text.Length
+            lines.SelectedText = "&"
+            Assert.Equal("ABCDEF" & vbCrLf & "DAND", lines.Text)
+            Assert.Equal(lines.Text.Length, lines.SelectionStart)
         End Using
     End Sub
 
@@ -115,6 +124,14 @@ Public Class CInputTextBoxTests
             box.LeaveBox()
             Assert.Equal("NONE", box.Text)
             Assert.Equal(Color.DarkGray, box.ForeColor)
+        End Using
+
+        Using form As New Form, panel As New Panel, box As New KeyBox
+            panel.Controls.Add(box)
+            form.Controls.Add(panel)
+            box.Text = "A"
+            box.LeaveBox()
+            Assert.Equal(Color.Blue, box.ForeColor)
         End Using
     End Sub
 

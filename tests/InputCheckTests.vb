@@ -6,7 +6,8 @@ Public Class InputCheckTests
         Assert.False(CinputCheckCommon.CheckMaxLength("abcd", "3"))
         Assert.False(CinputCheckCommon.CheckMaxLength(-123, "3"))
         Assert.True(CinputCheckCommon.CheckMaxLength(Date.Today, "0"))
-        Assert.False(CinputCheckCommon.CheckMaxLength(1.5, "9"))
+        Assert.True(CinputCheckCommon.CheckMaxLength(1.5, "3"))
+        Assert.False(CinputCheckCommon.CheckMaxLength(1234.5D, "5"))
         Assert.False(CinputCheckCommon.CheckMaxLength("abc", "x"))
     End Sub
 

@@ -334,9 +334,9 @@ Public Class CInputTextBox
         Dim ret As Boolean = False
         RemoveHandler Me.TextChanged, AddressOf CInputTextBox_TextChanged
         Try
-            ' Position is compared with the code page 949 byte count of Text. At or beyond that
-            ' count the data is appended instead of inserted.
-            If System.Text.Encoding.GetEncoding(949).GetByteCount(Me.Text) > position Then
+            ' Position is a character index into Text. At or beyond its length the data is
+            ' appended instead of inserted.
+            If Me.Text.Length > position Then
                 REM 지정된 위치에 문자열을 삽입시킴.
                 Me.Text = Me.Text.Insert(position, data)
             Else
@@ -1216,7 +1216,7 @@ Public Class CInputTextBox
                     ' discarded.
                     If iBufLineCounter = MaxInputLine Then
                         If Not s.Length <= MaxInputCharsInLine Then
-                            s.Remove(MaxInputCharsInLine - 1, s.Length - MaxInputCharsInLine)
+                            s = s.Remove(MaxInputCharsInLine, s.Length - MaxInputCharsInLine)
                         End If
                         tmpBufString &= vbCrLf & s
                     ElseIf iBufLineCounter < MaxInputLine Then
@@ -1476,7 +1476,7 @@ Public Class CInputTextBox
                 Dim arrstrSelection As String() = Me.Text.Substring(0, Me.SelectionStart).Split(CChar(vbCrLf))
                 _SecondLineLines = arrstrSelection.Length
                 For zx As Integer = 0 To arrstrSelection.Length - 2
-                    _FirstLineLenght += arrstrSelection(arrstrSelection.Length - 1).Length
+                    _FirstLineLenght += arrstrSelection(zx).Length
                 Next
                 _FirstLineLenght += arrstrSelection(arrstrSelection.Length - 1).Length
                 _FirstLineLenght += (_SecondLineLines - 1) * 2
@@ -1549,7 +1549,9 @@ Public Class CInputTextBox
                         End If
                     ElseIf (o = "="c) Then
                         If Me._UseTranslatedString Then tmpCharString = " EQUAL"
-                        iUnieligability += (tmpCharString.Length - 1)
+                        If iReturnCharFLG Then
+                            iUnieligability += (tmpCharString.Length - 1)
+                        End If
                     ElseIf (o = ">"c) Then
                         If Me._UseTranslatedString Then tmpCharString = "IS MORE THAN"
                         If iReturnCharFLG Then
@@ -1774,7 +1776,7 @@ Public Class CInputTextBox
                 iBufLineCounter += 1
                 If iBufLineCounter = MaxInputLine Then
                     If Not s.Length <= MaxInputCharsInLine Then
-                        s = s.Remove(MaxInputCharsInLine - 1, s.Length - MaxInputCharsInLine)
+                        s = s.Remove(MaxInputCharsInLine, s.Length - MaxInputCharsInLine)
                     End If
                     tmpBufString &= vbCrLf & s
                 ElseIf iBufLineCounter < MaxInputLine Then
@@ -1835,11 +1837,11 @@ Public Class CInputTextBox
         End If
 
         Dim bClosing As Boolean = False
-        ' Directly on a Form or GroupBox the box counts as closing. Otherwise its container must
-        ' be a UserControl, or the CType below throws InvalidCastException.
+        ' Directly on a Form or GroupBox, or in a container control that is not a UserControl,
+        ' the box counts as closing.
         If (TypeOf Me.Parent Is Form) Or (TypeOf Me.Parent Is GroupBox) Then
             bClosing = True
-        ElseIf TypeOf CType(Me.GetContainerControl, UserControl).ParentForm Is frmUserInterfaceForm Then
+        ElseIf TypeOf Me.GetContainerControl Is UserControl AndAlso TypeOf CType(Me.GetContainerControl, UserControl).ParentForm Is frmUserInterfaceForm Then
             bClosing = CType(CType(Me.GetContainerControl, UserControl).ParentForm, frmUserInterfaceForm).IsClosing
         Else
             bClosing = True

@@ -470,10 +470,9 @@ Partial Public Class CXmlLoadProcessor01
 					If TempXMLFileData.Version = Version Then
 					Else
 						Dim msg As String = ""
-						' Both sides are strings, so this is a string comparison, not a numeric
-						' one: "9" is greater than "10". Either branch only warns, and loading
-						' continues with the file's values.
-						If Version > TempXMLFileData.Version Then
+						' The version numbers are compared as numbers. Either branch only warns,
+						' and loading continues with the file's values.
+						If Val(Version) > Val(TempXMLFileData.Version) Then
 							MessageBox.Show("이전 프로그램에서 작성된 데이타 파일 입니다." & vbCrLf & vbCrLf & "읽어온 데이타를 반드시 확인 하십시오. ", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 						Else
 							MessageBox.Show("최신 버전으로 프로그램을 업데이트 하십시오.", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -598,9 +597,9 @@ Partial Public Class CXmlLoadProcessor01
 					If TempXMLFileData.Version = Version Then
 					Else
 						Dim msg As String = ""
-						' Same string comparison as in the first overload; both branches only
+						' Same numeric comparison as in the first overload; both branches only
 						' warn.
-						If Version > TempXMLFileData.Version Then
+						If Val(Version) > Val(TempXMLFileData.Version) Then
 							MessageBox.Show("이전 프로그램에서 작성된 데이타 파일 입니다." & vbCrLf & vbCrLf & "읽어온 데이타를 반드시 확인 하십시오. ", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 						Else
 							MessageBox.Show("최신 버전으로 프로그램을 업데이트 하십시오.", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -713,7 +712,7 @@ Partial Public Class CXmlLoadProcessor01
 					If TempXMLFileData.Version = Version Then
 					Else
 						Dim msg As String = ""
-						If Version > TempXMLFileData.Version Then
+						If Val(Version) > Val(TempXMLFileData.Version) Then
 							MessageBox.Show("이전 프로그램에서 작성된 데이타 파일 입니다." & vbCrLf & vbCrLf & "읽어온 데이타를 반드시 확인 하십시오. ", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 						Else
 							MessageBox.Show("최신 버전으로 프로그램을 업데이트 하십시오.", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)

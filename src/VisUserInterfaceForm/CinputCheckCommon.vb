@@ -27,9 +27,9 @@ Public Class CinputCheckCommon
 				Else
 					re_value = True
 				End If
-			ElseIf TypeOf (value) Is Integer Then
-				' The whole text form is counted, so a minus sign counts too. For example, -123
-				' has length 4.
+			ElseIf TypeOf (value) Is Integer OrElse TypeOf (value) Is Double OrElse TypeOf (value) Is Decimal Then
+				' The whole text form is counted, so a minus sign or a decimal point counts too. For
+				' example, -123 has length 4.
 				If value.ToString.Length > int_length Then
 					re_value = False
 				Else
