@@ -198,9 +198,6 @@ Public Class UCBottom
     ''' </summary>
     Private Sub lsvError_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lsvError.ItemSelectionChanged
 
-        Dim iii As Integer = 0
-
-        Dim MainForm As Form = Me.ParentForm
         Dim MainContainer As Control
 
         Dim ContentforCheck As Object
@@ -231,9 +228,6 @@ Public Class UCBottom
     ''' </summary>
     Private Sub lsvError_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lsvError.MouseUp
 
-        Dim iii As Integer = 0
-
-        Dim MainForm As Form = Me.ParentForm
         Dim MainContainer As Control
 
         Dim ContentforCheck As Object
@@ -248,8 +242,6 @@ Public Class UCBottom
 
         If Not IsNothing(_SelectedItem) Then
             If Me.ParentForm.Controls.Find(_SelectedItem.SubItems(2).Text, True).Length > 0 Then
-                MainContainer = Me.ParentForm.Controls.Find(_SelectedItem.SubItems(2).Text, True)(0)
-
                 MainContainer = Me.ParentForm.Controls.Find(_SelectedItem.SubItems(2).Text, True)(0)
                 MainContainer.Select()
                 MainContainer.Focus()

@@ -205,7 +205,6 @@ Public Class CInputTextBox
             Return _Mode
         End Get
         Set(ByVal value As CInputType.InputMode)
-            Dim attrCollection As AttributeCollection = TypeDescriptor.GetProperties(Me).Item("SerialType").Attributes
             ' ImeMode follows Mode: Disable for the Latin, digit and formatted modes, Hangul for
             ' the Korean modes, Alpha for Free. Any other mode also gets Disable.
             If value = CInputType.InputMode.EnglishOnly Or value = CInputType.InputMode.NumberOnly Or value = CInputType.InputMode.EnglishNumber Or value = CInputType.InputMode.Phone Or value = CInputType.InputMode.SerialNumber Or value = CInputType.InputMode.LongDate Or value = CInputType.InputMode.ShortDate Or value = CInputType.InputMode.Email Or value = CInputType.InputMode.NSerialNumber Then
@@ -1299,7 +1298,6 @@ Public Class CInputTextBox
     ''' </summary>
     Private Function GetStringByteLength(ByVal targetText As String) As Integer
         Dim returnbuffer As Integer
-        returnbuffer = System.Text.Encoding.GetEncoding(949).GetBytes(targetText).Length
         returnbuffer = System.Text.Encoding.GetEncoding(949).GetBytes(targetText).Length
         Return returnbuffer
     End Function

@@ -134,19 +134,12 @@ Partial Public Class CXmlLoadProcessor01
 				Dim itr As XPath.XPathNodeIterator
 				' SectionName is placed into the XPath text, so it must be a plain element name.
 				itr = XpathNavi.Select("/ROOT/" & SectionName & "/*", [nameSpace])
-				Dim rst(itr.Count, attNames.Length) As String
-				Dim i As Integer = 0
 				While itr.MoveNext = True
-					rst(i, 0) = itr.Current.Name
-					Dim j As Integer = 1
 					Dim TempNameCoultions As New PairCollection(Of String, String)
 					For Each attValue As String In attNames
-						rst(i, j) = itr.Current.GetAttribute(attValue, "")
 						TempNameCoultions.AddItem(attValue, itr.Current.GetAttribute(attValue, ""))
-						j += 1
 					Next
 					ReturnListData.AddItem(itr.Current.Name, TempNameCoultions)
-					i += 1
 				End While
 			End If
 		Catch e As Exception
@@ -273,7 +266,6 @@ Partial Public Class CXmlLoadProcessor01
 								Hash.AddItem(System.Enum.GetName(GetType(XmlMetaCotrolFileAttrName), XmlMetaCotrolFileAttrName.REQUIRED), "N")
 							End If
 
-							Dim TempMaxLen As Integer = 0
 							If Not IsNothing(MetaNode.Attributes(System.Enum.GetName(GetType(XmlMetaCotrolFileAttrName), XmlMetaCotrolFileAttrName.MAX_LENGTH))) = True Then
 								Dim max_len As String = MetaNode.Attributes(System.Enum.GetName(GetType(XmlMetaCotrolFileAttrName), XmlMetaCotrolFileAttrName.MAX_LENGTH)).Value
 								If Trim(max_len).Length > 0 Then
@@ -355,11 +347,6 @@ Partial Public Class CXmlLoadProcessor01
 		Dim ret As New CXml_META_VALUE
 
 		Try
-			Dim dirMan As New DirectoryManager
-			dirMan.ProgramName = System.Windows.Forms.Application.ProductName
-
-			Dim FormVersion As CXml_FormVersion = Nothing
-
 			Dim xpn As XPath.XPathNavigator
 			Dim xmlpn As XPath.XPathDocument
 			If File.Exists(FilePath) Then
@@ -469,7 +456,6 @@ Partial Public Class CXmlLoadProcessor01
 
 					If TempXMLFileData.Version = Version Then
 					Else
-						Dim msg As String = ""
 						' The version numbers are compared as numbers. Either branch only warns,
 						' and loading continues with the file's values.
 						If Val(Version) > Val(TempXMLFileData.Version) Then
@@ -491,7 +477,6 @@ Partial Public Class CXmlLoadProcessor01
 							Dim TempLoadedControlType As String = itr.Current.GetAttribute(System.Enum.GetName(GetType(XmlSaveFileAttrName), XmlSaveFileAttrName.CTRL_TYPE), "")
 
 							TempXMLFileData.MetaValues.Add(CXml_META_VALUE.MakeMetaValue(TempItemName, TempItemValue, TempItemType, TempLoadedControlType))
-							Dim NakedDump As Integer = 0
 						Else
 						End If
 
@@ -596,7 +581,6 @@ Partial Public Class CXmlLoadProcessor01
 
 					If TempXMLFileData.Version = Version Then
 					Else
-						Dim msg As String = ""
 						' Same numeric comparison as in the first overload; both branches only
 						' warn.
 						If Val(Version) > Val(TempXMLFileData.Version) Then
@@ -618,7 +602,6 @@ Partial Public Class CXmlLoadProcessor01
 							Dim TempLoadedControlType As String = itr.Current.GetAttribute(System.Enum.GetName(GetType(XmlSaveFileAttrName), XmlSaveFileAttrName.CTRL_TYPE), "")
 
 							TempXMLFileData.MetaValues.Add(CXml_META_VALUE.MakeMetaValue(TempItemName, TempItemValue, TempItemType, TempLoadedControlType))
-							Dim NakedDump As Integer = 0
 						Else
 						End If
 
@@ -711,7 +694,6 @@ Partial Public Class CXmlLoadProcessor01
 
 					If TempXMLFileData.Version = Version Then
 					Else
-						Dim msg As String = ""
 						If Val(Version) > Val(TempXMLFileData.Version) Then
 							MessageBox.Show("이전 프로그램에서 작성된 데이타 파일 입니다." & vbCrLf & vbCrLf & "읽어온 데이타를 반드시 확인 하십시오. ", "확인", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 						Else
@@ -731,7 +713,6 @@ Partial Public Class CXmlLoadProcessor01
 							Dim TempLoadedControlType As String = itr.Current.GetAttribute(System.Enum.GetName(GetType(XmlSaveFileAttrName), XmlSaveFileAttrName.CTRL_TYPE), "")
 
 							TempXMLFileData.MetaValues.Add(CXml_META_VALUE.MakeMetaValue(TempItemName, TempItemValue, TempItemType, TempLoadedControlType))
-							Dim NakedDump As Integer = 0
 						Else
 						End If
 
@@ -1023,9 +1004,6 @@ Partial Public Class CXmlLoadProcessor01
 					Integer.TryParse(MetaMaxLength, tmpMaxLength)
 				End If
 
-				If MetaCotrols = "dpkBLDate" Then
-					Console.Write("")
-				End If
 				fStatus = CXmlLoadProcessor01.SetControlDefaultValues(Form, MetaCotrols, tmpIsReq, tmpMaxLength)
 				If fStatus = False Then
 				End If
@@ -1165,7 +1143,6 @@ Partial Public Class CXmlLoadProcessor01
 		Dim ReturnValue As Boolean = False
 
 		Dim xtw As XmlTextWriter
-		Dim TempStringBuilder As StringBuilder
 		Dim xmlSetting As XmlWriterSettings
 		Dim xtr As XmlWriter
 
@@ -1174,7 +1151,6 @@ Partial Public Class CXmlLoadProcessor01
 		Dim nRoot As XmlElement
 		Dim atRoot_Name As XmlAttribute
 		Dim nForm As XmlElement
-		Dim atForm_Name As XmlAttribute
 		Dim nVersion As XmlElement
 		Dim atVersion_Version As XmlAttribute
 
@@ -1194,8 +1170,6 @@ Partial Public Class CXmlLoadProcessor01
 			' The writer encoding and the "euc-kr" declaration must name the same encoding, or a
 			' reader would decode the bytes differently.
 			xtw = New XmlTextWriter(New StreamWriter(FilePath, False, Encoding.GetEncoding("EUC-KR")))
-
-			TempStringBuilder = New StringBuilder
 
 			xmlSetting = New XmlWriterSettings()
 			xmlSetting.ConformanceLevel = ConformanceLevel.Auto
@@ -1465,7 +1439,6 @@ Partial Public Class CXmlLoadProcessor01
 		Dim ReturnList As New List(Of  PairCollection(Of String, Object))
 
 		Dim TempValue As Object = Nothing
-		Dim TempCtrlName As String = Nothing
 		Dim TempValuePairCollection As PairCollection(Of String, String) = Nothing
 
 		Try
@@ -1542,10 +1515,8 @@ Partial Public Class CXmlLoadProcessor01
 				ReturnPair = item
 				Return ReturnPair
 			  End If
-				Dim DataType As String = ""
 			Next
 		Catch et As Exception
-			Dim x As String = et.Message
 		End Try
 
 		VisLogger01.Log("CXmlLoadProcessor01:GetValueTypeFromXmlMetaValue", " 함수 GetValueTypeFromXmlMetaValue 에서 논리적 오류 발생" & " : " & MetaName)
@@ -1588,9 +1559,6 @@ Partial Public Class CXmlLoadProcessor01
 						End If
 
 					Case "FENVELIX.VisUserInterfaceForm.CInputTextBox"
-						If CStr(Value) <> "" Then
-							System.Console.WriteLine("")
-						End If
 						If CType(ResultFindControl(0), VisUserInterfaceForm.CInputTextBox).UseTransferInputMode = True Then
 							' Text whose every line fits MaxInputCharsInLine is kept as it is.
 							' Otherwise CreateMultiLine re-wraps it using the control's
@@ -1688,7 +1656,6 @@ Partial Public Class CXmlLoadProcessor01
 				ReturnNoUseManControlName = ControlName
 			End If
 		Catch e As Exception
-			Dim fs As String = e.Message
 			VisLogger01.Log("CXmlLoadProcessor01:SetValueToControls", e.Message)
 			VisLogger01.WriteException(e)
 			Return Nothing

@@ -278,13 +278,9 @@ Public Class CinputCheckCommon
 		Select Case myInputMode
 			Case System.Enum.GetName(GetType(CInputType.InputModeAttrName), CInputType.InputModeAttrName.CURRENCY)
 			Case System.Enum.GetName(GetType(CInputType.InputModeAttrName), CInputType.InputModeAttrName.NUMBER)
-				Dim onlyNumber As String = myitem.Key
 			Case System.Enum.GetName(GetType(CInputType.InputModeAttrName), CInputType.InputModeAttrName.TEXT)
-				Dim onlyKorManEng As String = myitem.Key
 			Case System.Enum.GetName(GetType(CInputType.InputModeAttrName), CInputType.InputModeAttrName.DATE)
-				Dim onlyDate As String = myitem.Key
 			Case System.Enum.GetName(GetType(CInputType.InputModeAttrName), CInputType.InputModeAttrName.MEMO)
-				Dim anything As String = myitem.Key
 			Case Else
 
 		End Select
