@@ -100,12 +100,12 @@ Public Class UCBottom
             Dim KOR_NAME As String = tempPair.FindByKey(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.KORNAME)).Item(0).Value
             Dim Essential As String = tempPair.FindByKey(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.ESSENTIAL)).Item(0).Value
 
-            Dim itemlib As ListViewItem = New ListViewItem
+            Dim listItem As ListViewItem = New ListViewItem
             Dim ctrl As System.Windows.Forms.Control
-            itemlib.Text = META_NAME
-            itemlib.ToolTipText = ERROR_TEXT
-            itemlib.SubItems.Add(ERROR_TEXT)
-            itemlib.SubItems.Add(CONTROL_NAME)
+            listItem.Text = META_NAME
+            listItem.ToolTipText = ERROR_TEXT
+            listItem.SubItems.Add(ERROR_TEXT)
+            listItem.SubItems.Add(CONTROL_NAME)
 
             If Essential = "Y" Then
 
@@ -117,12 +117,12 @@ Public Class UCBottom
                     ' share a key.
                     If formUI.Controls.Find(CONTROL_NAME, True).Length > 0 Then
                         ctrl = formUI.Controls.Find(CONTROL_NAME, True)(0)
-                        errSort.Add(ctrl.TabIndex, itemlib)
+                        errSort.Add(ctrl.TabIndex, listItem)
                     Else
-                        errSort.Add(999, itemlib)
+                        errSort.Add(999, listItem)
                     End If
                 Else
-                    errSort.Add(999, itemlib)
+                    errSort.Add(999, listItem)
                 End If
             End If
         Next
@@ -159,22 +159,22 @@ Public Class UCBottom
             Dim CONTROL_NAME As String = tempPair.FindByKey(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.CONTROL_NAME)).Item(0).Value
             Dim KOR_NAME As String = tempPair.FindByKey(System.Enum.GetName(GetType(FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item), FENVELIX.VisUserInterfaceForm.CInputType.Error_list_Item.KORNAME)).Item(0).Value
 
-            Dim itemlib As ListViewItem = New ListViewItem
+            Dim listItem As ListViewItem = New ListViewItem
             Dim ctrl As System.Windows.Forms.Control
-            itemlib.Text = META_NAME
-            itemlib.ToolTipText = ERROR_TEXT
-            itemlib.SubItems.Add(ERROR_TEXT)
-            itemlib.SubItems.Add(CONTROL_NAME)
+            listItem.Text = META_NAME
+            listItem.ToolTipText = ERROR_TEXT
+            listItem.SubItems.Add(ERROR_TEXT)
+            listItem.SubItems.Add(CONTROL_NAME)
 
             If CONTROL_NAME.Trim.Length > 0 Then
                 If formUI.Controls.Find(CONTROL_NAME, True).Length > 0 Then
                     ctrl = formUI.Controls.Find(CONTROL_NAME, True)(0)
-                    errSort.Add(ctrl.TabIndex, itemlib)
+                    errSort.Add(ctrl.TabIndex, listItem)
                 Else
-                    errSort.Add(999, itemlib)
+                    errSort.Add(999, listItem)
                 End If
             Else
-                errSort.Add(999, itemlib)
+                errSort.Add(999, listItem)
             End If
         Next
 

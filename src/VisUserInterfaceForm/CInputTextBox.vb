@@ -652,11 +652,11 @@ Public Class CInputTextBox
                         RemoveHandler Me.TextChanged, AddressOf CInputTextBox_TextChanged
                         If Me.SelectionLength > 0 Then
                             Dim forCompareBuffer As String = Me.Text.Substring(0, Me.SelectionStart)
-                            ' iHeadERPos is where the caret's line starts, just after the last
+                            ' iHeadPos is where the caret's line starts, just after the last
                             ' CRLF before it. The tail is the caret's column plus the pasted
                             ' length.
-                            Dim iHeadERPos As Integer = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
-                            Dim iTailPos As Integer = _StartingPoint - iHeadERPos + tmpTargetString.Length              '테일위치
+                            Dim iHeadPos As Integer = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
+                            Dim iTailPos As Integer = _StartingPoint - iHeadPos + tmpTargetString.Length              '테일위치
                             If iTailPos > MaxInputCharsInLine Then
                                 ' Each wrap the paste causes adds a CRLF, so the caret is moved 2
                                 ' further for every full line width the tail reaches. Example:
@@ -672,14 +672,14 @@ Public Class CInputTextBox
                             Me.Text = Me.Text.Remove(Me.SelectionStart, Me.SelectionLength)
                         Else
                             Dim forCompareBuffer As String = ""
-                            Dim iHeadERPos As Integer = 0
+                            Dim iHeadPos As Integer = 0
                             Dim iTailPos As Integer = 0
                             If Me.SelectionStart = 0 Then
                                 iTailPos = tmpTargetString.Length
                             Else
                                 forCompareBuffer = Me.Text.Substring(0, Me.SelectionStart)
-                                iHeadERPos = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
-                                iTailPos = _StartingPoint - iHeadERPos + tmpTargetString.Length              '테일위치
+                                iHeadPos = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
+                                iTailPos = _StartingPoint - iHeadPos + tmpTargetString.Length              '테일위치
                             End If
                             _PasteMovingPos = CInt(Math.Floor(iTailPos / MaxInputCharsInLine) * 2)
                         End If
@@ -1084,7 +1084,7 @@ Public Class CInputTextBox
                 If tmpLineBuffer.Length <= MaxInputLine Then
                     REM 입력 글자수 크기만큼 해당라인 자르고 끝에는 vbcrlf 를 삽입
                     Dim MaxLineWidth As Integer = MaxInputCharsInLine
-                    Dim iCutOMark As Integer = tmpLineBuffer.Length     '원래라인테일포지션
+                    Dim iLineCount As Integer = tmpLineBuffer.Length     '원래라인테일포지션
                     REM 원래라인수만큼 스트링작성
                     REM 마지막줄에서 넘치는 내용이나 제한선보다아래라인룰에서 넘치는내용저장해놓을것.
                     REM 해당 internalData 의 앞에 내용 삽입 및 지정된 라인수급 데이터 작성됨.
@@ -1094,40 +1094,40 @@ Public Class CInputTextBox
                     ' MaxInputCharsInLine characters. If there is none, it is cut at exactly that
                     ' width. The tail goes to the front of the next line, which the loop visits
                     ' later, so one key can ripple a wrap down several lines.
-                    While i < iCutOMark
+                    While i < iLineCount
                         Dim tmpLine As String = tmpLineBuffer(i)
                         ' Trailing spaces count only when deciding whether the line overflows and
                         ' where its last break is. The cut itself is applied to the untrimmed
                         ' stored line.
                         tmpLine = RTrim(tmpLine)
                         If tmpLine.Length > MaxLineWidth Then
-                            Dim SpaceOMark As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(vbTab)
-                            Dim _ntmarkpos As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(" "c)
-                            Dim _ntmarkposmos As Integer = MaxInputCharsInLine
+                            Dim iLastTabPos As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(vbTab)
+                            Dim iLastSpacePos As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(" "c)
+                            Dim iCutPos As Integer = MaxInputCharsInLine
                             ' A break character at index 0 does not count. Example with width 10:
                             ' in "hello world again" the last space within "hello worl" is at 5,
                             ' so the cut falls at 6. That leaves "hello " and moves "world again"
                             ' down.
-                            If SpaceOMark > 0 Or _ntmarkpos > 0 Then
-                                If SpaceOMark > _ntmarkpos Then
-                                    _ntmarkposmos = SpaceOMark + 1
+                            If iLastTabPos > 0 Or iLastSpacePos > 0 Then
+                                If iLastTabPos > iLastSpacePos Then
+                                    iCutPos = iLastTabPos + 1
                                 Else
-                                    _ntmarkposmos = _ntmarkpos + 1
+                                    iCutPos = iLastSpacePos + 1
                                 End If
-                                If _ntmarkposmos > MaxInputCharsInLine Then
-                                    _ntmarkposmos = MaxInputCharsInLine
+                                If iCutPos > MaxInputCharsInLine Then
+                                    iCutPos = MaxInputCharsInLine
                                 End If
                             End If
                             REM 최종라인에 도달하지 않고 해당라인에 자른후 나머지 문자열이 존재할경우
                             If i < MaxInputLine - 1 Then
                                 REM 해당라인에 대한 자투리 문자열이 존재한다면 다음라인으로 이동
-                                If _ntmarkposmos > 0 And _ntmarkposmos <= tmpLineBuffer(i).Length Then
-                                    If tmpLineBuffer(i).Length - _ntmarkposmos > 0 Then
+                                If iCutPos > 0 And iCutPos <= tmpLineBuffer(i).Length Then
+                                    If tmpLineBuffer(i).Length - iCutPos > 0 Then
 
                                         ' Any stray CR or LF in the tail is dropped, so it cannot
                                         ' start an extra line once joined below.
-                                        Dim myBelow As String = tmpLineBuffer(i).Substring(_ntmarkposmos, tmpLineBuffer(i).Length - _ntmarkposmos).Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
-                                        tmpLineBuffer(i) = tmpLineBuffer(i).Substring(0, _ntmarkposmos)
+                                        Dim myBelow As String = tmpLineBuffer(i).Substring(iCutPos, tmpLineBuffer(i).Length - iCutPos).Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
+                                        tmpLineBuffer(i) = tmpLineBuffer(i).Substring(0, iCutPos)
                                         Dim iBelowStrCounter As Integer = 0
                                         For j As Integer = 0 To i - 1
                                             iBelowStrCounter += tmpLineBuffer(j).Length
@@ -1165,10 +1165,10 @@ Public Class CInputTextBox
                                         Else
                                             If Not (i + 1 > MaxInputLine) Then
                                                 ' There is no next line, so one is appended.
-                                                ' iCutOMark grows so that the loop also visits the
+                                                ' iLineCount grows so that the loop also visits the
                                                 ' new line and can wrap it again.
                                                 ReDim Preserve tmpLineBuffer(i + 1)
-                                                iCutOMark += 1
+                                                iLineCount += 1
                                                 tmpLineBuffer(i + 1) = RTrim(myBelow) & RTrim(tmpLineBuffer(i + 1))
                                                 If Not (_StartingPoint < iBeforeExceedAndTheTextBoxLooks) Then
                                                     _2ndmovingpos += 2
@@ -1254,15 +1254,15 @@ Public Class CInputTextBox
                                     ' goes further by the distance back to the last space before
                                     ' it plus 2.
                                     If _BasicSection <= MaxInputCharsInLine And _BasicSection + GetTranslatedString(e.KeyChar).Length > MaxInputCharsInLine Then
-                                        Dim _bef_removeplus As Integer = 0
-                                        _bef_removeplus = Me.Text.Substring(0, _BasicSection).LastIndexOf(" ")
-                                        If _bef_removeplus <> -1 Then
-                                            _bef_removeplus = _BasicSection - _bef_removeplus
-                                            _bef_removeplus += 2
+                                        Dim _movedWordShift As Integer = 0
+                                        _movedWordShift = Me.Text.Substring(0, _BasicSection).LastIndexOf(" ")
+                                        If _movedWordShift <> -1 Then
+                                            _movedWordShift = _BasicSection - _movedWordShift
+                                            _movedWordShift += 2
                                         Else
-                                            _bef_removeplus = 2
+                                            _movedWordShift = 2
                                         End If
-                                        Me.SelectionStart = _BasicSection + GetTranslatedString(e.KeyChar).Length + _bef_removeplus
+                                        Me.SelectionStart = _BasicSection + GetTranslatedString(e.KeyChar).Length + _movedWordShift
                                     Else
                                         Me.SelectionStart = _BasicSection + GetTranslatedString(e.KeyChar).Length
                                     End If
@@ -1380,10 +1380,10 @@ Public Class CInputTextBox
     ''' </summary>
     Private Sub CInputTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.TextChanged
         RemoveHandler Me.TextChanged, AddressOf CInputTextBox_TextChanged
-        ' Caret before normalizing. It is shifted later by iUnieligability, the net number of
+        ' Caret before normalizing. It is shifted later by iCaretShift, the net number of
         ' characters the translation added or removed before the caret.
-        Dim _2ndMovingPos As Integer = Me.SelectionStart
-        Dim iUnieligability As Integer = 0
+        Dim _CaretPos As Integer = Me.SelectionStart
+        Dim iCaretShift As Integer = 0
 
         REM ===마스크 숫자체크
         If MaskUse And Trim(Mask).Length > 0 Then
@@ -1409,19 +1409,19 @@ Public Class CInputTextBox
             REM 해당 text_box 가 영문 상태로 가져가야할 모드일 경우
             REM ime_mode 한글 존재시 제거되도록.
             Dim _bExistKoreanCharInBuff As Boolean = False
-            For Each srnge As Char In strTempString.ToCharArray
-                If Me.IsKoreanChar(srnge) Then
+            For Each textChar As Char In strTempString.ToCharArray
+                If Me.IsKoreanChar(textChar) Then
                     _bExistKoreanCharInBuff = True
                 Else
-                    strText &= srnge
+                    strText &= textChar
                 End If
             Next
             If _bExistKoreanCharInBuff Then
                 ' Text is rewritten only when Hangul was found, and the caret index is restored
                 ' afterwards.
-                Dim _tmpslctrsttlnm As Integer = Me.SelectionStart
+                Dim _tmpSelectionStart As Integer = Me.SelectionStart
                 Me.Text = strText
-                Me.SelectionStart = _tmpslctrsttlnm
+                Me.SelectionStart = _tmpSelectionStart
                 Me.SelectionLength = 0
                 Me.ScrollToCaret()
             End If
@@ -1465,21 +1465,21 @@ Public Class CInputTextBox
 
             Dim MSline() As String = Me.Text.Replace(vbCrLf, GlobalConst.C_SEPARATE_DOUBLEINTEGRAL).Split(CChar(GlobalConst.C_SEPARATE_DOUBLEINTEGRAL))
 
-            Dim _FirstLineLenght As Integer = 0
-            Dim _SecondLineLines As Integer = 0
+            Dim _CaretOffset As Integer = 0
+            Dim _CaretLine As Integer = 0
             If (Me.SelectionStart > 0) Then
-                ' _SecondLineLines is the caret's 1-based line, counted by splitting on CR.
-                ' _FirstLineLenght is used to decide which characters of that line lie before the
+                ' _CaretLine is the caret's 1-based line, counted by splitting on CR.
+                ' _CaretOffset is used to decide which characters of that line lie before the
                 ' caret.
                 Dim arrstrSelection As String() = Me.Text.Substring(0, Me.SelectionStart).Split(CChar(vbCrLf))
-                _SecondLineLines = arrstrSelection.Length
-                For zx As Integer = 0 To arrstrSelection.Length - 2
-                    _FirstLineLenght += arrstrSelection(zx).Length
+                _CaretLine = arrstrSelection.Length
+                For iLine As Integer = 0 To arrstrSelection.Length - 2
+                    _CaretOffset += arrstrSelection(iLine).Length
                 Next
-                _FirstLineLenght += arrstrSelection(arrstrSelection.Length - 1).Length
-                _FirstLineLenght += (_SecondLineLines - 1) * 2
+                _CaretOffset += arrstrSelection(arrstrSelection.Length - 1).Length
+                _CaretOffset += (_CaretLine - 1) * 2
             End If
-            Dim _LineSeedMark As Integer = 0
+            Dim _LineIndex As Integer = 0
             Dim iReturnCounter As Integer = 0
             Dim iReturnCharFLG As Boolean = False
             Dim tmpChar As String = ""
@@ -1489,15 +1489,15 @@ Public Class CInputTextBox
                 For Each o In k.ToCharArray
 
                     ' iReturnCharFLG is True for characters before the caret: every character on
-                    ' an earlier line, and on the caret's line those up to _FirstLineLenght. Only
+                    ' an earlier line, and on the caret's line those up to _CaretOffset. Only
                     ' those move the caret when translated.
-                    If _LineSeedMark < _SecondLineLines - 1 Then
+                    If _LineIndex < _CaretLine - 1 Then
                         iReturnCharFLG = True
                     Else
-                        If _LineSeedMark > _SecondLineLines - 1 Then
+                        If _LineIndex > _CaretLine - 1 Then
                             iReturnCharFLG = False
                         Else
-                            If ((_LineSeedMark * 2) + iReturnCounter > _FirstLineLenght) Then
+                            If ((_LineIndex * 2) + iReturnCounter > _CaretOffset) Then
                                 iReturnCharFLG = False
                             Else
                                 iReturnCharFLG = True
@@ -1510,29 +1510,29 @@ Public Class CInputTextBox
                         If iReturnCharFLG Then
                             ' Each translation before the caret adds its length minus one: '&' to
                             ' "AND" adds 2, and '?' to nothing adds -1.
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "#"c) Then
                         If Me._UseTranslatedString Then tmpCharString = "NO"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "$"c) Then
                         ' '$', '~', '[', ']' and '\' are translated even when UseTranslatedString
                         ' is off.
                         tmpCharString = "USD"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "%"c) Then
                         If Me._UseTranslatedString Then tmpCharString = "PCT"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "&"c) Then
                         If Me._UseTranslatedString Then tmpCharString = "AND"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = ";"c) Then
                         If Me._UseTranslatedString Then tmpCharString = ":"
@@ -1543,17 +1543,17 @@ Public Class CInputTextBox
                     ElseIf (o = "<"c) Then
                         If Me._UseTranslatedString Then tmpCharString = " IS LESS THAN"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "="c) Then
                         If Me._UseTranslatedString Then tmpCharString = " EQUAL"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = ">"c) Then
                         If Me._UseTranslatedString Then tmpCharString = "IS MORE THAN"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "@"c) Then
                         ' In Email mode '@' stays, keeping the address separator. Elsewhere it
@@ -1563,7 +1563,7 @@ Public Class CInputTextBox
                         Else
                             If Me._UseTranslatedString Then tmpCharString = "AT"
                             If iReturnCharFLG Then
-                                iUnieligability += (tmpCharString.Length - 1)
+                                iCaretShift += (tmpCharString.Length - 1)
                             End If
                         End If
                     ElseIf (o = "["c) Then
@@ -1573,7 +1573,7 @@ Public Class CInputTextBox
                     ElseIf (o = "\"c) Then
                         tmpCharString = "KRW"
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     ElseIf (o = "]"c) Then
                         tmpCharString = ")"
@@ -1592,7 +1592,7 @@ Public Class CInputTextBox
                     ElseIf (o = "?"c Or o = "^"c Or o = "`"c Or o = "|"c) Then
                         tmpCharString = ""
                         If iReturnCharFLG Then
-                            iUnieligability += (tmpCharString.Length - 1)
+                            iCaretShift += (tmpCharString.Length - 1)
                         End If
                     Else
                         tmpCharString = o
@@ -1608,16 +1608,16 @@ Public Class CInputTextBox
                     tmpChar = tmpChar & vbCrLf & myBuffer
                 End If
                 myBuffer = ""
-                _LineSeedMark += 1
+                _LineIndex += 1
             Next
             Me.Text = tmpChar
             ' The caret keeps its place relative to the text before it: the old index plus the net
             ' change the translation made ahead of it.
-            Me.SelectionStart = _2ndMovingPos + iUnieligability
+            Me.SelectionStart = _CaretPos + iCaretShift
             Me.SelectionLength = 0
             Me.ScrollToCaret()
-            _2ndMovingPos = Me.SelectionStart
-            iUnieligability = 0
+            _CaretPos = Me.SelectionStart
+            iCaretShift = 0
             _IsFirstLine = True
             tmpChar = ""
             MSline = Me.Text.Replace(vbCrLf, GlobalConst.C_SEPARATE_DOUBLEINTEGRAL).Split(CChar(GlobalConst.C_SEPARATE_DOUBLEINTEGRAL))
@@ -1660,7 +1660,7 @@ Public Class CInputTextBox
 
         End If
 
-        ' Caret after translation, the base for the second wrap pass. iUnieligability restarts at
+        ' Caret after translation, the base for the second wrap pass. iCaretShift restarts at
         ' 0 and now counts what the wrap and '+' insert ahead of the caret.
         Dim intPosition As Integer = Me.SelectionStart
         REM 입력제한 체크 추가
@@ -1677,34 +1677,34 @@ Public Class CInputTextBox
             REM 사이즈 제한 => 내부의 사이즈를 벗어나면 next line 생성 및 제거
             '===============================
             Dim MaxLineWidth As Integer = MaxInputCharsInLine
-            Dim iCutOMark As Integer = tmpLineBuffer.Length     '원래라인테일포지션
+            Dim iLineCount As Integer = tmpLineBuffer.Length     '원래라인테일포지션
             REM 원래라인수만큼 스트링작성
             REM 마지막줄에서 넘치는 내용이나 제한선보다아래라인룰에서 넘치는내용저장해놓을것.
             REM 해당 internalData 의 앞에 내용 삽입 및 지정된 라인수급 데이터 작성됨.
             Dim i As Integer = 0
-            While i < iCutOMark
+            While i < iLineCount
                 Dim tmpLine As String = tmpLineBuffer(i)
                 If tmpLine.Length > MaxLineWidth Then
-                    Dim SpaceOMark As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(vbTab)           'vbTab
-                    Dim _ntmarkpos As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(" "c)
-                    Dim _ntmarkposmos As Integer = MaxInputCharsInLine
-                    If SpaceOMark > 0 Or _ntmarkpos > 0 Then
-                        If SpaceOMark > _ntmarkpos Then
-                            _ntmarkposmos = SpaceOMark + 1
+                    Dim iLastTabPos As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(vbTab)           'vbTab
+                    Dim iLastSpacePos As Integer = tmpLine.Substring(0, MaxInputCharsInLine).LastIndexOf(" "c)
+                    Dim iCutPos As Integer = MaxInputCharsInLine
+                    If iLastTabPos > 0 Or iLastSpacePos > 0 Then
+                        If iLastTabPos > iLastSpacePos Then
+                            iCutPos = iLastTabPos + 1
                         Else
-                            _ntmarkposmos = _ntmarkpos + 1
+                            iCutPos = iLastSpacePos + 1
                         End If
-                        If _ntmarkposmos > MaxInputCharsInLine Then
-                            _ntmarkposmos = MaxInputCharsInLine
+                        If iCutPos > MaxInputCharsInLine Then
+                            iCutPos = MaxInputCharsInLine
                         End If
                     End If
                     REM 최종라인에 도달하지 않고 해당라인에 자른후 나머지 문자열이 존재할경우
                     If i < MaxInputLine - 1 Then
                         REM 해당라인에 대한 자투리 문자열이 존재한다면 다음라인으로 이동
-                        If _ntmarkposmos > 0 And _ntmarkposmos <= tmpLineBuffer(i).Length Then
-                            If tmpLineBuffer(i).Length - _ntmarkposmos > 0 Then
-                                Dim myBelow As String = tmpLineBuffer(i).Substring(_ntmarkposmos, tmpLineBuffer(i).Length - _ntmarkposmos).Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
-                                tmpLineBuffer(i) = tmpLineBuffer(i).Substring(0, _ntmarkposmos)
+                        If iCutPos > 0 And iCutPos <= tmpLineBuffer(i).Length Then
+                            If tmpLineBuffer(i).Length - iCutPos > 0 Then
+                                Dim myBelow As String = tmpLineBuffer(i).Substring(iCutPos, tmpLineBuffer(i).Length - iCutPos).Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
+                                tmpLineBuffer(i) = tmpLineBuffer(i).Substring(0, iCutPos)
                                 Dim iBelowStrCounter As Integer = 0
                                 For j As Integer = 0 To i - 1
                                     iBelowStrCounter += tmpLineBuffer(j).Length
@@ -1727,17 +1727,17 @@ Public Class CInputTextBox
                                         tmpLineBuffer(i + 1) = myBelow & RTrim(tmpLineBuffer(i + 1))
                                     End If
                                     If Not (intPosition < iBeforeExceedAndTheTextBoxLooks) Then
-                                        iUnieligability += 2
-                                        iUnieligability += RTrim(myBelow).Length
+                                        iCaretShift += 2
+                                        iCaretShift += RTrim(myBelow).Length
                                     End If
                                 Else
                                     If Not (i + 1 > MaxInputLine) Then
                                         ReDim Preserve tmpLineBuffer(i + 1)
-                                        iCutOMark += 1
+                                        iLineCount += 1
                                         tmpLineBuffer(i + 1) = RTrim(myBelow) & RTrim(tmpLineBuffer(i + 1))
                                         If Not (intPosition < iBeforeExceedAndTheTextBoxLooks) Then
-                                            iUnieligability += 2
-                                            iUnieligability += RTrim(myBelow).Length
+                                            iCaretShift += 2
+                                            iCaretShift += RTrim(myBelow).Length
                                         End If
                                     End If
                                 End If
@@ -1767,7 +1767,7 @@ Public Class CInputTextBox
                     REM default_start > selection.start 변경 될 수 있음.
                     REM 따라서 빈번히 '+' 문자로 인해 문자열 데이터 변동 필요시 숙지요망
                     s = "+" & s
-                    iUnieligability += 1
+                    iCaretShift += 1
                     _2ndmovingpos_cancelor = False
                 End If
 
@@ -1791,7 +1791,7 @@ Public Class CInputTextBox
             Me.Text = tmpBufString
             ' The caret goes to its position before the wrap plus the characters inserted ahead of
             ' it.
-            Me.SelectionStart = intPosition + iUnieligability
+            Me.SelectionStart = intPosition + iCaretShift
             Me.SelectionLength = 0
             Me.ScrollToCaret()
         End If
@@ -2099,8 +2099,8 @@ Public Class CInputTextBox
                 End If
                 If Me.SelectionLength > 0 Then
                     Dim forCompareBuffer As String = Me.Text.Substring(0, Me.SelectionStart)
-                    Dim iHeadERPos As Integer = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
-                    Dim iTailPos As Integer = _StartingPoint - iHeadERPos + tmpTargetString.Length              '테일위치
+                    Dim iHeadPos As Integer = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
+                    Dim iTailPos As Integer = _StartingPoint - iHeadPos + tmpTargetString.Length              '테일위치
                     If iTailPos > MaxInputCharsInLine Then
                         _2ndmovingpos = CInt(Math.Floor(iTailPos / MaxInputCharsInLine) * 2)
                         If ((tmpTargetString.Length - tmpTargetString.Replace(vbCrLf, "").Length) > 0) Then
@@ -2110,8 +2110,8 @@ Public Class CInputTextBox
                     Me.Text = Me.Text.Remove(Me.SelectionStart, Me.SelectionLength)
                 Else
                     Dim forCompareBuffer As String = Me.Text.Substring(0, Me.SelectionStart)
-                    Dim iHeadERPos As Integer = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
-                    Dim iTailPos As Integer = _StartingPoint - iHeadERPos + tmpTargetString.Length              '테일위치
+                    Dim iHeadPos As Integer = forCompareBuffer.LastIndexOf(vbCrLf) + 2    '헤드위치
+                    Dim iTailPos As Integer = _StartingPoint - iHeadPos + tmpTargetString.Length              '테일위치
                     _2ndmovingpos = CInt(Math.Floor(iTailPos / MaxInputCharsInLine) * 2)
                 End If
                 Me.Text = Me.Text.Insert(_StartingPoint, tmpTargetString)

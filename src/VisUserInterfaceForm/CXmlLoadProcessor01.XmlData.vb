@@ -135,11 +135,11 @@ Partial Public Class CXmlLoadProcessor01
 				' SectionName is placed into the XPath text, so it must be a plain element name.
 				itr = XpathNavi.Select("/ROOT/" & SectionName & "/*", [nameSpace])
 				While itr.MoveNext = True
-					Dim TempNameCoultions As New PairCollection(Of String, String)
+					Dim TempNameCollection As New PairCollection(Of String, String)
 					For Each attValue As String In attNames
-						TempNameCoultions.AddItem(attValue, itr.Current.GetAttribute(attValue, ""))
+						TempNameCollection.AddItem(attValue, itr.Current.GetAttribute(attValue, ""))
 					Next
-					ReturnListData.AddItem(itr.Current.Name, TempNameCoultions)
+					ReturnListData.AddItem(itr.Current.Name, TempNameCollection)
 				End While
 			End If
 		Catch e As Exception
@@ -1530,7 +1530,7 @@ Partial Public Class CXmlLoadProcessor01
 	''' is missing, Value is Nothing, the date was out of range, or an exception occurred.
 	''' </summary>
 	Public Shared Function SetValueToControls(ByVal Form As UserControl, ByVal ControlName As String, ByVal Value As Object, ByVal ValType As String) As String
-		Dim ReturnNoUseManControlName As String = Nothing
+		Dim ReturnControlName As String = Nothing
 
 		Dim ResultFindControl() As Control = Form.Controls.Find(ControlName, True)
 		Try
@@ -1650,10 +1650,10 @@ Partial Public Class CXmlLoadProcessor01
 						End If
 					Case Else
 						VisLogger01.Log("CXmlLoadProcessor01:SetValueToControls", "'" & ResultFindControl(0).GetType.FullName & "' Control Case is Not Implemented")
-						ReturnNoUseManControlName = ControlName
+						ReturnControlName = ControlName
 				End Select
 
-				ReturnNoUseManControlName = ControlName
+				ReturnControlName = ControlName
 			End If
 		Catch e As Exception
 			VisLogger01.Log("CXmlLoadProcessor01:SetValueToControls", e.Message)
@@ -1661,7 +1661,7 @@ Partial Public Class CXmlLoadProcessor01
 			Return Nothing
 		End Try
 
-		Return ReturnNoUseManControlName
+		Return ReturnControlName
 	End Function
 
 	''' <summary>

@@ -184,15 +184,15 @@ Public Class CinputCheckCommon
 					If max.Count > 0 AndAlso max(0).Value <> "-1" Then
 						If Not CheckMaxLength(CXmlLoadProcessor01.GetControlForMaxLengthCheck(FormControl, ControlName), max(0).Value) Then
 							Dim korvalue As String = Nothing
-							Dim tmptemp As CMetaNameValueType = CMetaNameValueType.FindMetaData(MetaValues, name)
+							Dim metaData As CMetaNameValueType = CMetaNameValueType.FindMetaData(MetaValues, name)
 
 
 							' This message first uses the control name, and the Korean name
 							' replaces it below when one exists.
-							Dim message As String = String.Format("'{0}' 은(는) 최대 길이 {1} 자를 초과 하였습니다. <값 : {2} >", ControlName, max(0).Value, tmptemp.Value)
+							Dim message As String = String.Format("'{0}' 은(는) 최대 길이 {1} 자를 초과 하였습니다. <값 : {2} >", ControlName, max(0).Value, metaData.Value)
 							If kor.Count > 0 Then
 								korvalue = kor(0).Value
-								message = String.Format("'{0}' 은(는) 최대 길이 {1} 자를 초과 하였습니다. <값 : {2} >", korvalue, max(0).Value, tmptemp.Value)
+								message = String.Format("'{0}' 은(는) 최대 길이 {1} 자를 초과 하였습니다. <값 : {2} >", korvalue, max(0).Value, metaData.Value)
 							End If
 							CreateErrorList.AddErrorList(returnValue, name, message, ControlName, korvalue, "N")
 						End If
